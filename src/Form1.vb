@@ -32,13 +32,13 @@ Public Class Form1
             Dim fileB = TextBoxFileB1.Text
 
             ' 获取输出文件夹（同源时为文件A所在文件夹）
-            Dim folder = If(CheckBoxSameIni.Checked OrElse String.IsNullOrEmpty(TextBoxOut.Text), IO.Path.GetDirectoryName(TextBoxFileA1.Text), TextBoxOut.Text)
+            Dim folder = If(CheckBoxSameIni.Checked OrElse String.IsNullOrEmpty(TextBoxOut.Text), Path.GetDirectoryName(TextBoxFileA1.Text), TextBoxOut.Text)
 
             ' 获取当前时间并格式化为字符串
             Dim timeStamp = DateTime.Now.ToString("yyyyMMdd_HHmmss")
 
             ' 构建输出文件路径
-            Dim outputFilePath = IO.Path.Combine(folder, $"合并_{timeStamp}.pdf")
+            Dim outputFilePath = Path.Combine(folder, $"合并_{timeStamp}.pdf")
 
             ' 调用合并逻辑
             If RadioButtonCase1.Checked Then
@@ -160,7 +160,7 @@ Public Class Form1
         If e.Data.GetDataPresent(DataFormats.FileDrop) Then
             Dim filePaths As String() = CType(e.Data.GetData(DataFormats.FileDrop), String())
             ' Only existing folders are accepted, not files.
-            If filePaths.Length > 0 AndAlso IO.Directory.Exists(filePaths(0)) Then
+            If filePaths.Length > 0 AndAlso Directory.Exists(filePaths(0)) Then
                 e.Effect = DragDropEffects.Copy
             Else
                 e.Effect = DragDropEffects.None
@@ -181,9 +181,9 @@ Public Class Form1
             Dim filePath As String = TextBoxFileA1.Text
 
             ' 检查文件路径是否为空或文件是否存在
-            If Not String.IsNullOrEmpty(filePath) AndAlso IO.File.Exists(filePath) Then
+            If Not String.IsNullOrEmpty(filePath) AndAlso File.Exists(filePath) Then
                 ' 获取文件所在的文件夹路径
-                Dim folderPath As String = IO.Path.GetDirectoryName(filePath)
+                Dim folderPath As String = Path.GetDirectoryName(filePath)
                 TextBoxOut.Text = folderPath
                 ' The box is locked only when it was filled from file A. It is not updated if file
                 ' A changes later.
