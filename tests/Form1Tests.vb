@@ -56,8 +56,9 @@ Public Class Form1Tests
     ' As WinForms does: DragEnter first, DragDrop only when DragEnter accepted the drop.
     Private Sub Drop(box As String, dropped As String)
         Dim e As New DragEventArgs(New DataObject(DataFormats.FileDrop, {dropped}), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.None)
-        Raise(Find(Of TextBox)(box), "OnDragEnter", e)
-        If e.Effect <> DragDropEffects.None Then Raise(Find(Of TextBox)(box), "OnDragDrop", e)
+        Dim target = Find(Of TextBox)(box)
+        Raise(target, "OnDragEnter", e)
+        If e.Effect <> DragDropEffects.None Then Raise(target, "OnDragDrop", e)
     End Sub
 
     ' A PDF whose pages have the given widths in points, so the merged order can be read back.
@@ -66,8 +67,9 @@ Public Class Form1Tests
         For Each width In widths
             doc.AddPage().Width = PdfSharp.Drawing.XUnit.FromPoint(width)
         Next
-        doc.Save(Path.Combine(dir, name))
-        Return Path.Combine(dir, name)
+        Dim file = Path.Combine(dir, name)
+        doc.Save(file)
+        Return file
     End Function
 
     Private Shared Function MergedWidths(folder As String) As Integer()
