@@ -67,17 +67,16 @@ Public Class Form1
 
         Dim pageCountA As Integer = docA.PageCount
         Dim pageCountB As Integer = docB.PageCount
-        ' The loop count comes from A alone. B needs at least pageCountA pages, or Pages() throws
-        ' and the Try in ButtonMerge_Click shows the error. Any extra B pages are never added.
-        Dim maxPages As Integer = pageCountA
+        ' The loop runs over the longer file, so no page of either file is left out.
+        Dim maxPages As Integer = Math.Max(pageCountA, pageCountB)
 
-        ' Pages alternate A, B, A, B, so the output holds 2 × pageCountA pages.
+        ' Pages alternate A, B, A, B; once the shorter file runs out, the longer one's pages follow alone.
         For i As Integer = 0 To maxPages - 1
-            outputDoc.AddPage(docA.Pages(i))
+            If i < pageCountA Then outputDoc.AddPage(docA.Pages(i))
+            If i >= pageCountB Then Continue For
             If isCase1 Then
                 ' Reverse order takes B from its last page backwards. With 4 pages in each file,
-                ' i=0 takes B index 3 and i=3 takes B index 0. If B is longer than A, its first
-                ' pages are the ones dropped.
+                ' i=0 takes B index 3 and i=3 takes B index 0.
                 outputDoc.AddPage(docB.Pages(pageCountB - i - 1))
             Else
                 outputDoc.AddPage(docB.Pages(i))
@@ -271,6 +270,9 @@ Public Class Form1
 
         ' 显示窗体
         form.ShowDialog()
+        ' A dialog shown with ShowDialog is not disposed when closed, and the form does not own the QR bitmap.
+        form.Dispose()
+        qrImage.Dispose()
     End Sub
 
 
