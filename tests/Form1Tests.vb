@@ -150,8 +150,9 @@ Public Class Form1Tests
     Sub Merge_ShowsErrorAndWritesNothing()
         Find(Of TextBox)("TextBoxFileA1").Text = Pdf("a.pdf", 101, 102)
         Assert.Equal({"错误"}, Click("ButtonMerge")) ' no file B
-        Find(Of TextBox)("TextBoxFileB1").Text = Path.Combine(dir, "b.pdf")
-        File.WriteAllText(Path.Combine(dir, "b.pdf"), "not a PDF")
+        Dim notPdf = Path.Combine(dir, "b.pdf")
+        File.WriteAllText(notPdf, "not a PDF")
+        Find(Of TextBox)("TextBoxFileB1").Text = notPdf
         Assert.Equal({"错误"}, Click("ButtonMerge")) ' no output folder
         Find(Of TextBox)("TextBoxOut").Text = dir
         Assert.Equal({"错误"}, Click("ButtonMerge")) ' B is no PDF
