@@ -136,9 +136,10 @@ Public Class Form1Tests
     Sub Merge_InterleavesBReversedOrInOrder()
         Find(Of TextBox)("TextBoxFileA1").Text = Pdf("a.pdf", 101, 102, 103)
         Find(Of TextBox)("TextBoxFileB1").Text = Pdf("b.pdf", 201, 202, 203)
-        Find(Of TextBox)("TextBoxOut").Text = Directory.CreateDirectory(Path.Combine(dir, "out")).FullName
+        Dim out = Directory.CreateDirectory(Path.Combine(dir, "out")).FullName
+        Find(Of TextBox)("TextBoxOut").Text = out
         Assert.Equal({""}, Click("ButtonMerge"))
-        Assert.Equal({101, 203, 102, 202, 103, 201}, MergedWidths(Path.Combine(dir, "out")))
+        Assert.Equal({101, 203, 102, 202, 103, 201}, MergedWidths(out))
 
         Find(Of RadioButton)("RadioButtonCase2").Checked = True
         Find(Of CheckBox)("CheckBoxSameIni").Checked = True
